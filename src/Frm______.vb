@@ -508,7 +508,7 @@ Public Class Frm_更新服務員
 
         Dim Client As New System.Net.WebClient()
         Try
-            Client.DownloadFile("http://www.vendor.example/download/Upinfo/LabBlackName.tmp", TempPath & "LabBlackName.tmp")
+            Client.DownloadFile(Configuration.ConfigurationManager.AppSettings("LabBlackNameUrl"), TempPath & "LabBlackName.tmp")
             Client = Nothing
             Try
                 Dim Lines = IO.File.ReadAllLines(TempPath & "LabBlackName.tmp", System.Text.Encoding.UTF8)
@@ -540,6 +540,7 @@ Public Class Frm_更新服務員
 
             MsgBoxA("更新遇到例外狀況，請連繫原廠。" & vbCrLf & ex.Message, "訊息")
             Me.Close()
+            Return True
         End Try
     End Function
 
