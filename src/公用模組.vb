@@ -10,7 +10,7 @@ Module 公用模組
         If p.ProcessName.StartsWith("mono") Then
             Try
                 For Each Arg As String In IO.File.ReadAllText("/proc/" & p.Id & "/cmdline").Split(ChrW(0))
-                    If Arg.EndsWith(".exe", StringComparison.OrdinalIgnoreCase) Then Return IO.Path.GetFileNameWithoutExtension(Arg)
+                    If Arg.EndsWith(".exe", StringComparison.OrdinalIgnoreCase) Then Return IO.Path.GetFileNameWithoutExtension(Arg.Replace("\"c, IO.Path.DirectorySeparatorChar))
                 Next
             Catch ex As Exception
             End Try
