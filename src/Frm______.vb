@@ -264,6 +264,7 @@ Public Class Frm_更新服務員
                 NotifyIcon1.Text = "更新服務員/下載更新中..."
                 Application.DoEvents()
                 My.Computer.Network.DownloadFile(NewFileDownloadPath, TempPath & DownLoadCompressFile, "", "", True, 100, True, FileIO.UICancelOption.ThrowException)
+                Timer1.Enabled = False
                 .Add("下載完成，正在解壓縮檔案，請稍候。")
                 ListBox1.SelectedIndex = .Count - 1
                 My.Application.DoEvents()
