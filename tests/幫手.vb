@@ -1,6 +1,3 @@
-Imports System.IO.Compression
-Imports System.Reflection
-
 '對話方塊與 xdotool 的點擊不能同時進行
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
@@ -22,7 +19,7 @@ Module 幫手
         Dim Site As String = 新目錄()
         File.WriteAllText(Site & "list.tmp", List)
         If Package Is Nothing Then
-            Using Source = File.OpenRead(輸出目錄 & "pwn12/PrintWorkNet.exe"), Zip As New GZipStream(File.Create(Site & "PrintWorkNet.gz"), CompressionMode.Compress)
+            Using Source = File.OpenRead(輸出目錄 & "pwn12/PrintWorkNet.exe"), Zip As New IO.Compression.GZipStream(File.Create(Site & "PrintWorkNet.gz"), IO.Compression.CompressionMode.Compress)
                 Source.CopyTo(Zip)
             End Using
         Else
@@ -60,11 +57,11 @@ Module 幫手
     End Function
 
     Sub 設定(Form As Frm_更新服務員, Name As String, Value As String)
-        GetType(Frm_更新服務員).GetField(Name, BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(Form, Value)
+        GetType(Frm_更新服務員).GetField(Name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(Form, Value)
     End Sub
 
     Function 欄位(Form As Frm_更新服務員, Name As String) As String
-        Return GetType(Frm_更新服務員).GetField(Name, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(Form)
+        Return GetType(Frm_更新服務員).GetField(Name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(Form)
     End Function
 
     Function 清單(Form As Frm_更新服務員) As String()
