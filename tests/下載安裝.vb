@@ -6,7 +6,7 @@ Public Class 下載安裝
         Dim PublicFolder = 新目錄(), Temp = 新目錄()
         Dim Running = 啟動(Folder & "PrintWorkNet.exe")
         Assert.NotNull(視窗("PrintWorkNet 9.4.0.11"))
-        Dim Updater = 啟動(Folder & "part.exe", PublicFolder & ",file://" & Site & "LabPrintinfo.txt,旭麗測試公司,PrintWork", Temp)
+        Dim Updater = 啟動更新服務員(Folder, Site, PublicFolder, Temp)
         Try
             按("下載更新")
             按("開始下載更新")
@@ -29,7 +29,7 @@ Public Class 下載安裝
         Dim Site = 網站("別的公司", "不是壓縮檔")
         Dim Folder = 更新服務員目錄("file://" & Site & "list.tmp")
         Dim PublicFolder = 新目錄()
-        Dim Updater = 啟動(Folder & "part.exe", PublicFolder & ",file://" & Site & "LabPrintinfo.txt,旭麗測試公司,PrintWork", 新目錄())
+        Dim Updater = 啟動更新服務員(Folder, Site, PublicFolder, 新目錄())
         Try
             按("下載更新")
             按("開始下載更新")

@@ -78,6 +78,11 @@ Module 幫手
         Return Folder
     End Function
 
+    '以主程式的參數啟動 Folder 裡的更新服務員，版本檔在 Site
+    Function 啟動更新服務員(Folder As String, Site As String, PublicFolder As String, Optional Temp As String = Nothing) As Process
+        Return 啟動(Folder & "part.exe", PublicFolder & ",file://" & Site & "LabPrintinfo.txt,旭麗測試公司,PrintWork", Temp)
+    End Function
+
     Function 啟動(Program As String, Optional Argument As String = "", Optional Temp As String = Nothing) As Process
         Dim Info As New ProcessStartInfo("mono", """" & Program & """ """ & Argument & """") With {.UseShellExecute = False}
         Info.EnvironmentVariables("MONO_IOMAP") = "all"
