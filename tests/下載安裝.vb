@@ -20,7 +20,8 @@ Public Class 下載安裝
         Finally
             If Not Updater.HasExited Then Updater.Kill()
             If Not Running.HasExited Then Running.Kill()
-            If ShowProcess("PrintWorkNet") <> 0 Then CloseProcess(ShowProcess("PrintWorkNet"))
+            Dim Started As Integer = ShowProcess("PrintWorkNet")
+            If Started <> 0 Then CloseProcess(Started)
         End Try
     End Sub
 

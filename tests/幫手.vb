@@ -29,8 +29,7 @@ Module 幫手
         Return Site
     End Function
 
-    '測試主機裡的表單: Load 不能執行，所以照 Load 的方式設定它的欄位
-    '測試主機的設定只改一次 (Mono 之下再改會讀到舊的)，指向測試自己的名單，每個測試再換掉名單的內容
+    '測試主機的設定只改一次，指向測試自己的名單，每個測試再換掉名單的內容
     ReadOnly 名單 As String = 設定名單(新目錄() & "list.tmp")
 
     Function 設定名單(List As String) As String
@@ -42,6 +41,7 @@ Module 幫手
         Return List
     End Function
 
+    '測試主機裡的表單: Load 不能執行，所以照 Load 的方式設定它的欄位
     Function 新表單(Site As String, Optional ExeFile As String = Nothing) As Frm_更新服務員
         File.Delete(名單)
         If File.Exists(Site & "list.tmp") Then File.Copy(Site & "list.tmp", 名單)
