@@ -5,17 +5,18 @@ Module 公用模組
         Return Array.Exists(Process.GetProcesses, Function(p) p.Id <> Current.Id AndAlso String.Compare(程式名稱(p), Current.ProcessName, True) = 0)
     End Function
 
-    '程式名稱 (Mono 之下別的程式都叫 mono-sgen，真正的程式是命令列上的 .exe)
+    '程式名稱 (Mono 之下別的程式都叫 mono-sgen，真正的程式是命令列上的 .exe)；列舉之後已經結束的程式傳回空字串
     Private Function 程式名稱(ByVal p As Process) As String
-        If p.ProcessName.StartsWith("mono") Then
-            Try
+        Try
+            If p.ProcessName.StartsWith("mono") Then
                 For Each Arg As String In IO.File.ReadAllText("/proc/" & p.Id & "/cmdline").Split(ChrW(0))
                     If Arg.EndsWith(".exe", StringComparison.OrdinalIgnoreCase) Then Return IO.Path.GetFileNameWithoutExtension(Arg.Replace("\"c, IO.Path.DirectorySeparatorChar))
                 Next
-            Catch ex As Exception
-            End Try
-        End If
-        Return p.ProcessName
+            End If
+            Return p.ProcessName
+        Catch ex As Exception
+            Return ""
+        End Try
     End Function
 
     Public Function MsgBoxA(ByVal Message As String, ByVal Title As String) As MsgBoxResult

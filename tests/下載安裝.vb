@@ -15,8 +15,9 @@ Public Class 下載安裝
             Assert.True(Running.WaitForExit(5000))
             Assert.Equal("9.4.0.12", 版本(PublicFolder & "PrintWorkNet.exe"))
             Assert.Equal("9.4.0.12", 版本(Folder & "PrintWorkNet.exe"))
-            Assert.Empty(Directory.GetFiles(Temp))
             Assert.NotNull(視窗("PrintWorkNet 9.4.0.12"))
+            '新的 PrintWorkNet 繼承了 TMPDIR，Mono 會在那裡暫時建立 CASESENSITIVETEST 檔
+            Assert.Empty(Directory.GetFiles(Temp).Where(Function(f) Not Path.GetFileName(f).StartsWith("CASESENSITIVETEST")))
         Finally
             If Not Updater.HasExited Then Updater.Kill()
             If Not Running.HasExited Then Running.Kill()
