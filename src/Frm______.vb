@@ -324,6 +324,7 @@ Public Class Frm_更新服務員
 
                 '這部份複製檔案到 公用路徑(使用者設定)
                 result = FileCopy(TempPath & AppExeName, CheckPath(PublicPath) & AppExeName)
+                Dim PublicCopyResult As String = result
                 If result <> "" Then
                     ListBox1.Items.Add("複製到公用目錄失敗。")
                     ListBox1.Items.Add(result)
@@ -361,7 +362,7 @@ Public Class Frm_更新服務員
                     ListBox1.SelectedIndex = .Count - 1
                 End If
 
-                If result <> "" Then
+                If result <> "" Or PublicCopyResult <> "" Then
                     .Add("更新失敗，請修正問題然後再試一次。")
                     ListBox1.SelectedIndex = .Count - 1
                     Button1.Enabled = True

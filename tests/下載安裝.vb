@@ -27,6 +27,23 @@ Public Class 下載安裝
     End Sub
 
     <Fact>
+    Sub 複製到公用目錄失敗時不算更新完畢()
+        Dim Site = 網站("別的公司")
+        Dim Updater = 啟動更新服務員(更新服務員目錄("file://" & Site & "list.tmp"), Site, 新目錄() & "沒有這個目錄/")
+        Try
+            按("下載更新")
+            按("開始下載更新")
+            Assert.False(Updater.WaitForExit(10000))
+            按("結束")
+            Assert.True(Updater.WaitForExit(10000))
+        Finally
+            If Not Updater.HasExited Then Updater.Kill()
+            Dim Started As Integer = ShowProcess("PrintWorkNet")
+            If Started <> 0 Then CloseProcess(Started)
+        End Try
+    End Sub
+
+    <Fact>
     Sub 套件不是GZip時不置換且可以結束()
         Dim Site = 網站("別的公司", "不是壓縮檔")
         Dim Folder = 更新服務員目錄("file://" & Site & "list.tmp")
