@@ -67,6 +67,7 @@ Public Class Frm_更新服務員
                 MsgBoxA(My.Resources.參數錯誤 & vbCrLf & My.Resources.請由主程式啟動更新管理員以確保版本一致性, "訊息")
                 Me.Close()
                 Me.Dispose()
+                Exit Sub
             End If
 
             destinationFileName = TempPath & "LabPrintinfo.txt"
@@ -151,7 +152,7 @@ Public Class Frm_更新服務員
                     Exit Sub
                 End If
 
-                VersionInfo2 = Replace(VersionInfo2, "9.4", "09.4")
+                If Microsoft.VisualBasic.Left(VersionInfo2, 3) = "9.4" Then VersionInfo2 = "0" & VersionInfo2
 
                 If Not 分解版本號碼(VersionInfo2, VerA2, VerB2, VerC2) Then '分解出 這三個不同段的版本編號
                     Beep()
