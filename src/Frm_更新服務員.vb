@@ -91,7 +91,6 @@ Public Class Frm_更新服務員
     Public Sub 下載更新()
         Panel1.Visible = False
 
-        Dim CompressTool As Boolean = False
         Dim ErrorMessage As String = ""
 
         With ListBox1.Items
@@ -405,7 +404,6 @@ Public Class Frm_更新服務員
         Try
             Using sr As StreamReader = File.OpenText(destinationFileName)
                 Dim s As String
-                Dim i As Integer = 0
                 s = sr.ReadLine
                 Do Until s Is Nothing
                     Dim commandlinestring() As String = Split(s, ",")
@@ -420,7 +418,6 @@ Public Class Frm_更新服務員
                         Exit Sub
                     End Try
 
-                    i += 1
                     s = sr.ReadLine
                 Loop
             End Using
@@ -458,8 +455,6 @@ Public Class Frm_更新服務員
                     File.Delete(SourceFile) '壓縮檔案執行後就直接刪除
                 End If
 
-                DestinationFile = ""
-                SourceFile = ""
                 Return ""
             Catch ex As Exception
                 If IO.File.Exists(SourceFile) = True Then
@@ -548,12 +543,10 @@ Public Class Frm_更新服務員
     End Function
 
 
-    Public Function 測試本機網路(ByRef [Message] As String) As Boolean
+    Public Function 測試本機網路(ByRef Message As String) As Boolean
         System.Windows.Forms.Cursor.Current = Cursors.WaitCursor
         Try
-            [Message] = ""
-            Dim result As Boolean = False
-
+            Message = ""
             Application.DoEvents()
             If My.Computer.Network.IsAvailable = True Then
                 Return True
@@ -562,7 +555,7 @@ Public Class Frm_更新服務員
             End If
 
         Catch ex As Exception
-            [Message] = ex.Message
+            Message = ex.Message
         End Try
 
         System.Windows.Forms.Cursor.Current = Cursors.Default
