@@ -229,11 +229,11 @@ Public Class Frm_更新服務員
     Public Function 分解版本號碼(ByVal VersionInfo2 As Object, ByRef VerA2 As Object, ByRef VerB2 As Object, ByRef VerC2 As Object) As Boolean
         Dim rtn As Boolean = False
         Try
-            Dim commandlinestring() As String = Split(VersionInfo2, ".")
+            Dim VersionData() As String = Split(VersionInfo2, ".")
 
-            VerA2 = commandlinestring(0)
-            VerB2 = commandlinestring(1)
-            VerC2 = commandlinestring(2)
+            VerA2 = VersionData(0)
+            VerB2 = VersionData(1)
+            VerC2 = VersionData(2)
             rtn = True
         Catch ex As Exception
             MsgBox(ex.Message)
@@ -406,12 +406,12 @@ Public Class Frm_更新服務員
                 Dim s As String
                 s = sr.ReadLine
                 Do Until s Is Nothing
-                    Dim commandlinestring() As String = Split(s, ",")
+                    Dim LineData() As String = Split(s, ",")
                     Try
 
-                        ProgramName = commandlinestring(0).Trim                         '程式名稱
-                        VersionInfo2 = commandlinestring(1).Trim
-                        NewFileDownloadPath = commandlinestring(2).Trim
+                        ProgramName = LineData(0).Trim                         '程式名稱
+                        VersionInfo2 = LineData(1).Trim
+                        NewFileDownloadPath = LineData(2).Trim
                     Catch ex As Exception
                         MsgBox("記錄檔內容錯誤。")
                         Me.Close()
